@@ -2,7 +2,7 @@ Option Strict On
 Option Explicit On
 
 
-Partial Class LabResult_LabResultPrintPreview
+Partial Public Class LabResult_LabResultPrintPreview
 
     '''<summary>
     '''Head1 control.
