@@ -9,9 +9,9 @@ FCGI_PORT=${FCGI_PORT:-9000}
 RUN=$ROOT/.run
 mkdir -p "$RUN"
 
-if ! dpkg -s mono-devel mono-fastcgi-server4 nginx-light postgresql >/dev/null 2>&1; then
+if ! dpkg -s mono-devel mono-fastcgi-server4 nginx-light postgresql curl >/dev/null 2>&1; then
     apt-get update
-    DEBIAN_FRONTEND=noninteractive apt-get install -y mono-devel mono-fastcgi-server4 nginx-light postgresql
+    DEBIAN_FRONTEND=noninteractive apt-get install -y mono-devel mono-fastcgi-server4 nginx-light postgresql curl
 fi
 
 if [ ! -f src/jqueryui/js/jquery-1.9.0.js ]; then
