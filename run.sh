@@ -30,8 +30,8 @@ trap stop EXIT
 trap exit INT TERM
 
 # PostgreSQL: the database, role and password of the connection string in src/web.config
-read -r PG_VERSION PG_CLUSTER _ < <(pg_lsclusters -h | head -1)
-if ! pg_lsclusters -h | head -1 | grep -q online; then
+read -r PG_VERSION PG_CLUSTER _ PG_STATUS _ < <(pg_lsclusters -h | head -1)
+if [[ $PG_STATUS != online* ]]; then
     pg_ctlcluster "$PG_VERSION" "$PG_CLUSTER" start
     STARTED+=("pg_ctlcluster $PG_VERSION $PG_CLUSTER stop")
 fi
