@@ -43,7 +43,8 @@ psql_admin() { runuser -u postgres -- psql -q -v ON_ERROR_STOP=1 "$@"; }
 PGPASSWORD=labresult psql -q -v ON_ERROR_STOP=1 -h 127.0.0.1 -U labresult -d labresult -f db/schema.sql
 
 MONO_IOMAP=all fastcgi-mono-server4 /applications=/:"$ROOT/src" /socket=tcp:127.0.0.1:$FCGI_PORT >"$RUN/fastcgi.log" 2>&1 &
-STARTED+=("kill $!")
+FCGI_PID=$!
+STARTED+=("kill $FCGI_PID")
 
 cat >"$RUN/nginx.conf" <<CONF
 worker_processes 1;
@@ -68,7 +69,8 @@ CONF
 nginx -c "$RUN/nginx.conf"
 STARTED+=("nginx -c $RUN/nginx.conf -s quit")
 
-until curl -s -o /dev/null http://127.0.0.1:$PORT/SignIn.ashx; do sleep 1; done
+# nginx answers 502 until the server is up; stop if the server has died meanwhile
+until curl -sf -o /dev/null http://127.0.0.1:$PORT/SignIn.ashx; do kill -0 $FCGI_PID; sleep 1; done
 echo "Serving http://127.0.0.1:$PORT/LabResult/LabResultPrintPreview.aspx?ResultType=NORMAL"
 
 if [ "${1:-}" = test ]; then
