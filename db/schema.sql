@@ -15,7 +15,7 @@ insert into Patient values ('P001', 'John Mathew', 45, 'M'), ('P002', 'Mary Jose
 insert into PAssessment values ('A001', 'IP001', 'P001', 'H1', true, 'LI'), ('A002', 'IP002', 'P003', 'H2', true, 'OT');
 insert into LabResult values
     ('B001', '2026-12-02', 'H1', 'P001', 'Electrolytes', 'Potassium', 7.2, 3.5, 5.1, 2.5, 6.5, '2026-12-02 09:15', 'Lee Wong'),
-    ('B002', '2026-12-05', 'H1', 'P002', 'Electrolytes', 'Sodium', 148, 135, 145, 120, 160, '2026-12-05 10:30', 'Lee Wong'),
+    ('B002', '2026-12-05', 'H1', 'P002', 'Urea & Electrolytes', 'Sodium', 148, 135, 145, 120, 160, '2026-12-05 10:30', 'Lee Wong'),
     ('B003', '2026-12-08', 'H1', 'P001', 'Blood Sugar', 'Glucose', 90, 70, 110, 40, 400, '2026-12-08 08:00', 'Lee Wong'),
     ('B004', '2026-12-10', 'H2', 'P003', 'Bone Profile', 'Calcium', 15.1, 8.5, 10.5, 6.0, 13.0, '2026-12-10 11:45', 'Nina Das'),
     ('B005', '2026-11-20', 'H1', 'P002', 'Blood Count', 'Hemoglobin', 5.1, 12, 16, 7, 20, '2026-11-20 14:00', 'Lee Wong');

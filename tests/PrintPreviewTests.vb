@@ -40,6 +40,7 @@ Public Class PrintPreviewTests
         Assert.Equal(Flag = "2", Html.Contains("<b>Status</b>"))
         If Flag = "2" Then
             Assert.Contains("Sodium", Html)
+            Assert.Contains("Urea &amp; Electrolytes", Html)
             Assert.Matches("Potassium(.|\n)*Panic(.|\n)*Sodium(.|\n)*Abnormal", Html)
         End If
         Assert.Contains("From 01/12/2026 To 31/12/2026", Html)

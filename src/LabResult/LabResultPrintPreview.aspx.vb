@@ -230,55 +230,55 @@ Partial Class LabResult_LabResultPrintPreview
 
                     strTable.AppendLine(" <td style='width: 6%;margin-left: 10px;'  class='td2'>")
                     If Not IsDBNull(Dt.Rows(i)("PT_NO")) Then
-                        strTable.AppendLine(Dt.Rows(i)("PT_NO"))
+                        strTable.AppendLine(HttpUtility.HtmlEncode(Dt.Rows(i)("PT_NO")))
                     End If
                     strTable.AppendLine("  </td>")
                     strTable.AppendLine("  <td style='width: 11%;'  class='td3'>")
                     If Not IsDBNull(Dt.Rows(i)("PTC_NAME")) Then
-                        strTable.AppendLine(Dt.Rows(i)("PTC_NAME"))
+                        strTable.AppendLine(HttpUtility.HtmlEncode(Dt.Rows(i)("PTC_NAME")))
                     End If
                     strTable.AppendLine("   </td>")
 
                     strTable.AppendLine("  <td style='width: 4%;'  class='td4'>")
                     If Not IsDBNull(Dt.Rows(i)("AGEGENDER")) Then
-                        strTable.AppendLine(Dt.Rows(i)("AGEGENDER"))
+                        strTable.AppendLine(HttpUtility.HtmlEncode(Dt.Rows(i)("AGEGENDER")))
                     End If
                     strTable.AppendLine("    </td>")
 
                     strTable.AppendLine("     <td style='width: 5%;'  class='td5'>")
                     If Not IsDBNull(Dt.Rows(i)("BM_NO")) Then
-                        strTable.AppendLine(Dt.Rows(i)("BM_NO"))
+                        strTable.AppendLine(HttpUtility.HtmlEncode(Dt.Rows(i)("BM_NO")))
                     End If
 
                     strTable.AppendLine("</td>")
 
                     strTable.AppendLine(" <td style='width: 17%;'  class='td6'>")
                     If Not IsDBNull(Dt.Rows(i)("BilledProcedure")) Then
-                        strTable.AppendLine(Dt.Rows(i)("BilledProcedure"))
+                        strTable.AppendLine(HttpUtility.HtmlEncode(Dt.Rows(i)("BilledProcedure")))
                     End If
                     strTable.AppendLine("   </td>")
 
                     strTable.AppendLine("  <td style='width:16%;'  class='td7'>")
                     If Not IsDBNull(Dt.Rows(i)("TESTNAME")) Then
-                        strTable.AppendLine(Dt.Rows(i)("TESTNAME"))
+                        strTable.AppendLine(HttpUtility.HtmlEncode(Dt.Rows(i)("TESTNAME")))
                     End If
                     strTable.AppendLine("    </td>")
 
                     strTable.AppendLine("    <td style='width: 4%;'  class='td4'>")
                     If Not IsDBNull(Dt.Rows(i)("RESULT")) Then
-                        strTable.AppendLine(Dt.Rows(i)("RESULT"))
+                        strTable.AppendLine(HttpUtility.HtmlEncode(Dt.Rows(i)("RESULT")))
                     End If
                     strTable.AppendLine("    </td> ")
 
                     strTable.AppendLine("    <td style='width: 6%;'  class='td2'>")
                     If Not IsDBNull(Dt.Rows(i)("AbnormalRange")) Then
-                        strTable.AppendLine(Dt.Rows(i)("AbnormalRange"))
+                        strTable.AppendLine(HttpUtility.HtmlEncode(Dt.Rows(i)("AbnormalRange")))
                     End If
                     strTable.AppendLine("</td>")
 
                     strTable.AppendLine("    <td style='width: 6%;'  class='td2'>")
                     If Not IsDBNull(Dt.Rows(i)("PanicRange")) Then
-                        strTable.AppendLine(Dt.Rows(i)("PanicRange"))
+                        strTable.AppendLine(HttpUtility.HtmlEncode(Dt.Rows(i)("PanicRange")))
                     End If
                     strTable.AppendLine("</td>")
 
@@ -289,14 +289,14 @@ Partial Class LabResult_LabResultPrintPreview
                     strTable.AppendLine("   </td>")
                     strTable.AppendLine("  <td style='width: 12%;' class='td8'>")
                     If Not IsDBNull(Dt.Rows(i)("LabTechnician")) Then
-                        strTable.AppendLine(Dt.Rows(i)("LabTechnician"))
+                        strTable.AppendLine(HttpUtility.HtmlEncode(Dt.Rows(i)("LabTechnician")))
                     End If
                     strTable.AppendLine("</td>")
 
                     If IntFlag = 2 Then
                         strTable.AppendLine("  <td style='width: 5%;' class='td8 '>")
                         If Not IsDBNull(Dt.Rows(i)("status")) Then
-                            strTable.AppendLine(Dt.Rows(i)("status"))
+                            strTable.AppendLine(HttpUtility.HtmlEncode(Dt.Rows(i)("status")))
                         End If
                         strTable.AppendLine("</td>")
                     End If
