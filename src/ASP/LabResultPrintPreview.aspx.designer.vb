@@ -33,8 +33,7 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Private Function __BuildControl__control2() As HtmlTitle
-            Dim title As New HtmlTitle()
-            Return title
+            Return New HtmlTitle()
         End Function
 
         <DebuggerNonUserCode()>
@@ -77,18 +76,12 @@ Namespace ASP
             Dim head As New HtmlHead("head")
             Me.Head1 = head
             head.ID = "Head1"
-            Dim title As HtmlTitle = Me.__BuildControl__control2()
-            Dim link1, link2, link3, link4 As HtmlLink
             Dim parser As IParserAccessor = head
-            parser.AddParsedSubObject(title)
-            link1 = Me.__BuildControl__control3()
-            parser.AddParsedSubObject(link1)
-            link2 = Me.__BuildControl__control4()
-            parser.AddParsedSubObject(link2)
-            link3 = Me.__BuildControl__control5()
-            parser.AddParsedSubObject(link3)
-            link4 = Me.__BuildControl__control6()
-            parser.AddParsedSubObject(link4)
+            parser.AddParsedSubObject(Me.__BuildControl__control2())
+            parser.AddParsedSubObject(Me.__BuildControl__control3())
+            parser.AddParsedSubObject(Me.__BuildControl__control4())
+            parser.AddParsedSubObject(Me.__BuildControl__control5())
+            parser.AddParsedSubObject(Me.__BuildControl__control6())
             head.SetRenderMethodDelegate(New RenderMethod(AddressOf Me.__RenderHead1))
             Return head
         End Function
@@ -130,11 +123,9 @@ Namespace ASP
             Me.divtitle = div
             CType(div, IAttributeAccessor).SetAttribute("class", "TitleDisplay")
             div.ID = "divtitle"
-            Dim titleSpan As HtmlGenericControl
             Dim parser As IParserAccessor = div
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "            "))
-            titleSpan = Me.__BuildControlspTitle()
-            parser.AddParsedSubObject(titleSpan)
+            parser.AddParsedSubObject(Me.__BuildControlspTitle())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "        "))
             Return div
         End Function
@@ -148,8 +139,7 @@ Namespace ASP
             grid.CssClass = "CommonTable"
             grid.AutoGenerateColumns = False
             grid.GridLines = GridLines.None
-            Dim width As New Unit(100.0R, UnitType.Percentage)
-            grid.Width = width
+            grid.Width = New Unit(100.0R, UnitType.Percentage)
             grid.EmptyDataRowStyle.HorizontalAlign = HorizontalAlign.Center
             Return grid
         End Function
@@ -160,11 +150,9 @@ Namespace ASP
             Me.PrintAreaDiv = div
             div.ID = "PrintAreaDiv"
             CType(div, IAttributeAccessor).SetAttribute("style", "display: block")
-            Dim grid As GridView
             Dim parser As IParserAccessor = div
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                "))
-            grid = Me.__BuildControlgrdList()
-            parser.AddParsedSubObject(grid)
+            parser.AddParsedSubObject(Me.__BuildControlgrdList())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "            "))
             Return div
         End Function
@@ -174,14 +162,11 @@ Namespace ASP
             Dim form As New HtmlForm()
             Me.frmPrintPreview = form
             form.ID = "frmPrintPreview"
-            Dim titleDiv, printArea As HtmlGenericControl
             Dim parser As IParserAccessor = form
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "        "))
-            titleDiv = Me.__BuildControldivtitle()
-            parser.AddParsedSubObject(titleDiv)
+            parser.AddParsedSubObject(Me.__BuildControldivtitle())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "        <div>" & vbCrLf & "            &nbsp;&nbsp;" & vbCrLf & "            &nbsp;&nbsp; Lab Results&nbsp;" & vbCrLf & vbCrLf & "            "))
-            printArea = Me.__BuildControlPrintAreaDiv()
-            parser.AddParsedSubObject(printArea)
+            parser.AddParsedSubObject(Me.__BuildControlPrintAreaDiv())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "        </div>" & vbCrLf & "    "))
             Return form
         End Function
@@ -189,15 +174,11 @@ Namespace ASP
         <DebuggerNonUserCode()>
         Private Sub __BuildControlTree(ByVal __ctrl As labresult_labresultprintpreview_aspx)
             Me.InitializeCulture()
-            Dim head As HtmlHead
-            Dim form As HtmlForm
             Dim parser As IParserAccessor = __ctrl
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & vbCrLf & "<!DOCTYPE html PUBLIC ""-//W3C//DTD XHTML 1.0 Transitional//EN"" ""http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd"">" & vbCrLf & "<html xmlns=""http://www.w3.org/1999/xhtml"">" & vbCrLf))
-            head = Me.__BuildControlHead1()
-            parser.AddParsedSubObject(head)
+            parser.AddParsedSubObject(Me.__BuildControlHead1())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "<body>" & vbCrLf & "    "))
-            form = Me.__BuildControlfrmPrintPreview()
-            parser.AddParsedSubObject(form)
+            parser.AddParsedSubObject(Me.__BuildControlfrmPrintPreview())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "</body>" & vbCrLf & "</html>" & vbCrLf))
         End Sub
 
